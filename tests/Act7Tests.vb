@@ -48,8 +48,8 @@ Public Class Act7Tests
         Return act.AddContact("Jane", "Doe", "p", "m", "c", "s", "z", "co", "cn", "f", "e", "w", "1 rue" & vbNewLine & "Royale", "Sales" & vbNewLine & "Manager", note, attach)
     End Function
 
-    Private Function SavedContact(ByVal pos As Integer) As XElement
-        Return XDocument.Load(pad).Root.<contact>(pos - 1)
+    Private Function SavedJane() As XElement
+        Return XDocument.Load(pad).Root.<contact>(2)
     End Function
 
     <Fact>
@@ -89,7 +89,7 @@ Public Class Act7Tests
     Public Sub AddContact_SavesFieldsNoteAndPicture()
         File.WriteAllText(picture, "picture")
         Assert.True(AddJane(LoggedOn(), "Met her", picture))
-        Dim saved = SavedContact(3)
+        Dim saved = SavedJane()
         Assert.Equal("Jane Doe|m|s|c|e|w|p|z|cn|Sales Manager|1 rue Royale|co|f", String.Join("|", saved.Attributes().Select(Function(a) a.Value)))
         Assert.Equal("Met her", saved.<note>.Value)
         Assert.Equal("Access", saved.<history>.@type)
@@ -100,7 +100,7 @@ Public Class Act7Tests
     <Fact>
     Public Sub AddContact_EmptyNoteAndPicture_AddsNeither()
         Assert.True(AddJane(LoggedOn(), "", ""))
-        Assert.Empty(SavedContact(3).Elements())
+        Assert.Empty(SavedJane().Elements())
     End Sub
 
     <Fact>
