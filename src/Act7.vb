@@ -34,10 +34,10 @@ Public Class Act7
                 For ind = 0 To Nlist.Count - 1
                     n = Nlist.Item(ind)
                     Try
-                        ' SelectedRtf inserts at the caret and leaves the caret after the insert,
-                        ' so rtf.Text holds every note converted so far, not just this one.
+                        ' The box is cleared first, so rtf.Text holds just this note, which is appended.
+                        rtf.Clear()
                         rtf.SelectedRtf = n.NoteText
-                        allNotes = rtf.Text
+                        allNotes = allNotes & rtf.Text
                     Catch ex As Exception
                         ' Note text that will not parse as RTF is appended raw on a new line.
                         allNotes = allNotes & vbNewLine & n.NoteText
@@ -50,7 +50,7 @@ Public Class Act7
                 field = ActFwk.Contacts.GetContactFieldDescriptor(FieldName, True)
                 value = field.GetValue(MyContact)
                 ' A missing field value comes back as an empty string.
-                If value <> Nothing Then
+                If value IsNot Nothing Then
                     Return value.ToString()
                 Else
                     Return ""
@@ -61,6 +61,8 @@ Public Class Act7
             ' never receives an exception from here.
             MessageBox.Show(ex.Message, "Cardiris")
             Return ""
+        Finally
+            rtf.Dispose()
         End Try
     End Function
 
@@ -114,6 +116,7 @@ Public Class Act7
             End If
         Catch pd As Act.Framework.PermissionDeniedException
             MessageBox.Show(pd.Message, "Cardiris")
+            Return False
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Cardiris")
             Return False
@@ -146,6 +149,8 @@ Public Class Act7
             Catch exc As Exception
                 MessageBox.Show(exc.Message, "Cardiris")
                 Return False
+            Finally
+                logform.Dispose()
             End Try
         End Try
         Return True

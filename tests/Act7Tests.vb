@@ -25,13 +25,13 @@ Public Class Act7Tests
     End Sub
 
     ' Writes the PAD file and creates the class: Chris's password is "secret", Pat may only
-    ' browse, and the first of the two contacts has a note in RTF.
+    ' browse, and the first of the two contacts has a plain note, then one in RTF.
     Private Function Created(ByVal logon As String) As Object
         Timer.Start()
         Dim db = <database logon=<%= logon %>>
                      <user name="Chris" password="secret"/>
                      <user name="Pat" password="pat" role="Browse"/>
-                     <contact TBL_CONTACT.FULLNAME="Ann Lee"><note>{\rtf1\ansi Met at the fair.\par}</note></contact>
+                     <contact TBL_CONTACT.FULLNAME="Ann Lee"><note>it\'s late</note><note>{\rtf1\ansi Met at the fair.\par}</note></contact>
                      <contact TBL_CONTACT.FULLNAME="Bob Ray"/>
                  </database>
         db.Save(pad)
@@ -124,7 +124,7 @@ Public Class Act7Tests
     Public Sub GetContactFieldValue_OneBased_NotesAsPlainText()
         Dim act = LoggedOn()
         Assert.Equal("Bob Ray", act.GetContactFieldValue("""TBL_CONTACT.FULLNAME""", 2))
-        Assert.Equal("Met at the fair." & vbLf, act.GetContactFieldValue("NOTES", 1))
+        Assert.Equal(vbNewLine & "it\'s late" & "Met at the fair." & vbLf, act.GetContactFieldValue("NOTES", 1))
     End Sub
 
     <Fact>
