@@ -108,7 +108,7 @@ Public Class Act7
 
                 mytype = "picture"
                 myHistoryType = ActFwk.Histories.GetHistoryType("Access")
-                mySupp = ActFwk.SupplementalFileManager.CreateAttachment(Act.Framework.SupplementalFiles.AttachmentMate.CopyFile, attach, mytype, False)
+                mySupp = ActFwk.SupplementalFileManager.CreateAttachment(Act.Framework.SupplementalFiles.AttachmentMode.CopyFile, attach, mytype, False)
                 ' The picture hangs off a history entry of type "Access", dated now, with an empty
                 ' comment.
                 MyHistory = ActFwk.Histories.CreateHistory(MyContact, Guid.Empty, myHistoryType, False, DateTime.Now, DateTime.Now, mycomment, "", mySupp)

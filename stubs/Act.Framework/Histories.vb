@@ -29,7 +29,7 @@ End Namespace
 
 Namespace SupplementalFiles
 
-    Public Enum AttachmentMate
+    Public Enum AttachmentMode
         CopyFile
     End Enum
 
@@ -41,7 +41,7 @@ Namespace SupplementalFiles
         Friend Framework As ActFramework
 
         ' CopyFile copies the file, under a new unique name, into the folder beside the PAD file.
-        Public Function CreateAttachment(ByVal mate As AttachmentMate, ByVal filePath As String, ByVal type As String, ByVal isShortcut As Boolean) As Attachment
+        Public Function CreateAttachment(ByVal mode As AttachmentMode, ByVal filePath As String, ByVal type As String, ByVal isShortcut As Boolean) As Attachment
             Dim copy = Path.Combine(Directory.CreateDirectory(Framework.FileFolder()).FullName, Guid.NewGuid().ToString("N") & "-" & Path.GetFileName(filePath))
             File.Copy(filePath, copy)
             Return New Attachment With {.FilePath = copy}
