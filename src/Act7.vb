@@ -26,7 +26,6 @@ Public Class Act7
         Try
             ' NOTES is answered from the contact's note list rather than from a field descriptor.
             If FieldName = "NOTES" Then
-                Dim ntype As New Notes.NoteType(Notes.SystemNoteType.General)
                 Dim Nlist As Notes.NoteList = ActFwk.Notes.GetNotes(Nothing, MyContact)
                 Dim ind As Long
                 Dim n As Notes.Note
