@@ -130,7 +130,7 @@ Public Class Act7
         Try
             ' The first attempt passes no credentials, and any failure opens the logon dialog
             ' prefilled with the given name and password.
-            ActFwk.LogOn(Replace(sPADFilePath, Chr(34), ""))
+            ActFwk.LogOn(Replace(sPADFilePath, ControlChars.Quote, ""))
         Catch ex As Exception
             Dim logform As New LogonForm(sActUserName, sUserPassword, labelusr, labelpsw, title)
             logform.ShowDialog()
@@ -138,7 +138,7 @@ Public Class Act7
                 If logform.DialogResult = DialogResult.OK Then
                     ' The credentials come from LogonForm's shared fields, which the OK button
                     ' fills in.
-                    ActFwk.LogOn(Replace(sPADFilePath, Chr(34), ""), Replace(LogonForm.usrname, Chr(34), ""), Replace(LogonForm.usrpsw, Chr(34), ""))
+                    ActFwk.LogOn(Replace(sPADFilePath, ControlChars.Quote, ""), Replace(LogonForm.usrname, ControlChars.Quote, ""), Replace(LogonForm.usrpsw, ControlChars.Quote, ""))
                 Else
                     Return False
                 End If
@@ -174,7 +174,7 @@ Public Class Act7
         ' pos is 1-based, so pos 1 reads Item(0).
         MyContact = MyContactList.Item(pos - 1)
         ' Double quotes are removed from the field name, the same way the logon path is cleaned.
-        Return GetFieldValue(MyContact, Replace(FieldName, Chr(34), ""))
+        Return GetFieldValue(MyContact, Replace(FieldName, ControlChars.Quote, ""))
     End Function
 
     ''' <summary>
