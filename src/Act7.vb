@@ -16,7 +16,7 @@ Public Class Act7
 
     ' The ActFramework object handles circumstances for the entire application, and is our
     ' gateway to the ACT Framework API
-    Dim ActFwk As New ACT.Framework.ActFramework
+    Dim ActFwk As New Act.Framework.ActFramework
 
     ' Private GetFieldValue:
     ' Gets the string value representation of the given field of the given contact
@@ -44,7 +44,7 @@ Public Class Act7
                 Next
                 Return allNotes
             Else
-                Dim field As ACT.Framework.Contacts.ContactFieldDescriptor
+                Dim field As Act.Framework.Contacts.ContactFieldDescriptor
                 Dim value As Object
                 field = ActFwk.Contacts.GetContactFieldDescriptor(FieldName, True)
                 value = field.GetValue(MyContact)
