@@ -142,8 +142,8 @@ Public Class Act7
                 Else
                     Return False
                 End If
-            Catch pd As Act.Framework.InvalidLogonException
-                MessageBox.Show(pd.Message, "Cardiris")
+            Catch il As Act.Framework.InvalidLogonException
+                MessageBox.Show(il.Message, "Cardiris")
                 Return False
             Catch exc As Exception
                 MessageBox.Show(exc.Message, "Cardiris")
